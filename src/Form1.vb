@@ -38,14 +38,14 @@ Public Class Form1
     Private Sub UpdateNewProjectName()
         ' The new name of the project.
         Dim BaseDir As String = txtDirectoryPath.Text
-        ' This is the parent folder with its trailing backslash, e.g. "C:\Proj\A100" gives
-        ' "C:\Proj\". It is empty when the text has no backslash.
-        BaseDir = BaseDir.Substring(0, BaseDir.LastIndexOf("\") + 1)
+        ' This is the parent folder with its trailing path separator, e.g. "C:\Proj\A100" gives
+        ' "C:\Proj\". It is empty when the text has no path separator.
+        BaseDir = BaseDir.Substring(0, BaseDir.LastIndexOf(Path.DirectorySeparatorChar) + 1)
 
 
         If BaseDir <> "" Then
             Dim directory As String = ""
-            directory = txtDirectoryPath.Text.Substring(txtDirectoryPath.Text.LastIndexOf("\") + 1)
+            directory = txtDirectoryPath.Text.Substring(txtDirectoryPath.Text.LastIndexOf(Path.DirectorySeparatorChar) + 1)
             Dim newDirectory As String
 
             ' Remove the existing project name (obtained from directory).
@@ -123,14 +123,14 @@ Public Class Form1
                 Dim OldBaseDir As String
                 OldBaseDir = txtDirectoryPath.Text
                 Dim OldDesign As String
-                OldDesign = OldBaseDir.Substring(OldBaseDir.LastIndexOf("\") + 1) ' Enthält keine zeichenfolge altname vorhanden
+                OldDesign = OldBaseDir.Substring(OldBaseDir.LastIndexOf(Path.DirectorySeparatorChar) + 1) ' Enthält keine zeichenfolge altname vorhanden
                 Dim NewDesign As String
                 NewDesign = OldDesign.Replace(txtOldStrg.Text, txtNewName.Text)
                 ' This is the same fallback as in UpdateNewProjectName, so that BaseDir +
                 ' NewDesign matches the target folder shown in the label.
                 If NewDesign = OldDesign Then NewDesign = txtNewName.Text
                 Dim BaseDir As String
-                BaseDir = OldBaseDir.Substring(0, OldBaseDir.LastIndexOf("\") + 1)
+                BaseDir = OldBaseDir.Substring(0, OldBaseDir.LastIndexOf(Path.DirectorySeparatorChar) + 1)
 
                 Dim DrawFiles() As String
                 Dim file As String
@@ -153,7 +153,7 @@ Public Class Form1
                         CurrentFilePath = oDrawDoc.FullFileName
                         CurrentFilePath = CurrentFilePath.Replace(txtOldStrg.Text, txtOldStrg.Text)
 
-                        ' The path is relative to the source folder and starts with a backslash,
+                        ' The path is relative to the source folder and starts with a path separator,
                         ' e.g. "C:\Proj\A100\Sub\A100-01.idw" gives "\Sub\A100-01.idw".
                         Dim FileLocation As String = CurrentFilePath.Substring(txtDirectoryPath.Text.Length)
 
@@ -163,7 +163,7 @@ Public Class Form1
                         ' as in the file name.
                         SubLocation = FileLocation.Replace(txtOldStrg.Text, txtNewName.Text) ' zeichen ersetzen
                         Dim FileName As String
-                        FileName = SubLocation.Substring(SubLocation.LastIndexOf("\") + 1)
+                        FileName = SubLocation.Substring(SubLocation.LastIndexOf(Path.DirectorySeparatorChar) + 1)
 
                         If BTschreiben.Checked Then
 
@@ -188,7 +188,7 @@ Public Class Form1
                         oDrawFileSaveAs = oApprComp.FileSaveAs
 
                         ' Determine the location of the file, this works only for sub files though as this location is not changed as only the main folder will be renamed (same as main project file)
-                        Dim DrawFilePathPos As Integer = CurrentFilePath.LastIndexOf("\") + 1  'berechnet die länge des pfades bis zum letzten \ (also dem Schrägstrich kurz davor)
+                        Dim DrawFilePathPos As Integer = CurrentFilePath.LastIndexOf(Path.DirectorySeparatorChar) + 1  'berechnet die länge des pfades bis zum letzten \ (also dem Schrägstrich kurz davor)
                         ' The target path is the parent folder, the new design folder and the
                         ' renamed relative path, e.g. "C:\Proj\" + "B200" + "\Sub\B200-01.idw".
                         CurrentFilePath = BaseDir + NewDesign + SubLocation ' entnimmt eigentlich nur das namensschema, damit er künstlich die searchpath verändern kann
@@ -203,10 +203,10 @@ Public Class Form1
                         oSubReferencedDocs = oDrawDoc.AllReferencedDocuments
 
                         ' Ensure the file is located under the main project folder.
-                        If Directory.Exists(CurrentFilePath.Substring(0, CurrentFilePath.LastIndexOf("\") + 1)) = False Then
+                        If Directory.Exists(CurrentFilePath.Substring(0, CurrentFilePath.LastIndexOf(Path.DirectorySeparatorChar) + 1)) = False Then
                             Try
 
-                                Directory.CreateDirectory(CurrentFilePath.Substring(0, CurrentFilePath.LastIndexOf("\") + 1))
+                                Directory.CreateDirectory(CurrentFilePath.Substring(0, CurrentFilePath.LastIndexOf(Path.DirectorySeparatorChar) + 1))
                             Catch ex As Exception
                                 MsgBox("Erstellung des neuen Pfades für die Datei ist nicht möglich: """ & CurrentFilePath & """")
                                 btnOK.Enabled = True
@@ -233,7 +233,7 @@ Public Class Form1
                                 Dim NewRefFileLocation As String = RefFileLocation.Replace(txtOldStrg.Text, txtNewName.Text)
                                 'Namen speichern
                                 Dim RefFileName As String
-                                RefFileName = NewRefFileLocation.Substring(NewRefFileLocation.LastIndexOf("\") + 1)
+                                RefFileName = NewRefFileLocation.Substring(NewRefFileLocation.LastIndexOf(Path.DirectorySeparatorChar) + 1)
 
                                 ' Unlike the drawing, a referenced file only gets new properties
                                 ' when its relative path contains the fragment.
@@ -253,14 +253,14 @@ Public Class Form1
                                 End If
 
                                 ' Determine the location of the file, relative to the main project.
-                                DrawFilePathPos = CurrentRefFilePath.LastIndexOf("\") + 1  'berechnet die länge des pfades bis zum letzten \ (also dem Schrägstrich kurz davor)
+                                DrawFilePathPos = CurrentRefFilePath.LastIndexOf(Path.DirectorySeparatorChar) + 1  'berechnet die länge des pfades bis zum letzten \ (also dem Schrägstrich kurz davor)
                                 CurrentRefFilePath = BaseDir + NewDesign + NewRefFileLocation ' entnimmt eigentlich nur das namensschema, damit er künstlich die searchpath verändern kann
 
                                 ' Ensure the file is located under the main project folder.
-                                If Directory.Exists(CurrentRefFilePath.Substring(0, CurrentRefFilePath.LastIndexOf("\") + 1)) = False Then
+                                If Directory.Exists(CurrentRefFilePath.Substring(0, CurrentRefFilePath.LastIndexOf(Path.DirectorySeparatorChar) + 1)) = False Then
                                     Try
 
-                                        Directory.CreateDirectory(CurrentRefFilePath.Substring(0, CurrentRefFilePath.LastIndexOf("\") + 1))
+                                        Directory.CreateDirectory(CurrentRefFilePath.Substring(0, CurrentRefFilePath.LastIndexOf(Path.DirectorySeparatorChar) + 1))
                                     Catch ex As Exception
                                         MsgBox("Erstellung des neuen Pfades für die Datei ist nicht möglich: """ & CurrentRefFilePath & """")
                                         btnOK.Enabled = True
