@@ -227,7 +227,7 @@ Public Class Form1
 
                             ' Only references inside the source folder are added to the save.
                             ' Files outside it are not copied.
-                            If CurrentRefFilePath.StartsWith(txtDirectoryPath.Text) Then
+                            If CurrentRefFilePath.StartsWith(txtDirectoryPath.Text & Path.DirectorySeparatorChar) Then
                                 CurrentRefFilePath = CurrentRefFilePath.Replace(txtOldStrg.Text, txtOldStrg.Text)
                                 Dim RefFileLocation As String = CurrentRefFilePath.Substring(txtDirectoryPath.Text.Length)
                                 Dim NewRefFileLocation As String = RefFileLocation.Replace(txtOldStrg.Text, txtNewName.Text)

@@ -83,14 +83,15 @@ Public Class Form1Tests
 
     ''' <summary>
     ''' A100/ holds a drawing in a subfolder; it references an assembly, which references a part
-    ''' named with A100, one whose name lacks it and one outside A100. A100/OldVersions holds an
-    ''' old drawing. Then the window is filled in for A100 -> B200 with order number 4711.
+    ''' named with A100, one whose name lacks it and one outside A100, in the sibling folder
+    ''' A100_Norm. A100/OldVersions holds an old drawing. Then the window is filled in for
+    ''' A100 -> B200 with order number 4711.
     ''' </summary>
     Private Sub MakeDesignAndFillIn()
-        Write("Norm/N1.ipt", "Part Number=N1", "Project=P1")
+        Write("A100_Norm/N1.ipt", "Part Number=N1", "Project=P1")
         Write("A100/A100-02.ipt", "Part Number=A100-02", "Project=P1")
         Write("A100/Teile/Schraube.ipt", "Part Number=Schraube", "Project=P1")
-        Write("A100/A100-01.iam", "Part Number=A100-01", "Project=P1", "A100-02.ipt", "Teile/Schraube.ipt", Full("Norm/N1.ipt"))
+        Write("A100/A100-01.iam", "Part Number=A100-01", "Project=P1", "A100-02.ipt", "Teile/Schraube.ipt", Full("A100_Norm/N1.ipt"))
         Write("A100/A100-Zeichnungen/A100-01.idw", "Part Number=A100-01", "Project=P1", "../A100-01.iam")
         Write("A100/OldVersions/A100-00.idw", "Part Number=A100-00", "Project=P1", "../A100-01.iam")
         ChooseFolder(Full("A100"))
@@ -151,11 +152,11 @@ Public Class Form1Tests
         Click("btnOK")
         Assert.Equal({"Kopieren erfolgreich beendet."}, messages)
         Assert.Equal({"Part Number=B200-01", "Project=4711", Full("B200/B200-01.iam")}, Read("B200/B200-Zeichnungen/B200-01.idw"))
-        Assert.Equal({"Part Number=B200-01", "Project=4711", Full("B200/B200-02.ipt"), Full("B200/Teile/Schraube.ipt"), Full("Norm/N1.ipt")}, Read("B200/B200-01.iam"))
+        Assert.Equal({"Part Number=B200-01", "Project=4711", Full("B200/B200-02.ipt"), Full("B200/Teile/Schraube.ipt"), Full("A100_Norm/N1.ipt")}, Read("B200/B200-01.iam"))
         Assert.Equal({"Part Number=B200-02", "Project=4711"}, Read("B200/B200-02.ipt"))
         Assert.Equal({"Part Number=Schraube", "Project=P1"}, Read("B200/Teile/Schraube.ipt"))
         Assert.Equal(4, Directory.GetFiles(Full("B200"), "*", SearchOption.AllDirectories).Length)
-        Assert.Equal(originals, Snapshot().Where(Function(entry) Not entry.Key.StartsWith(Full("B200"))))
+        Assert.Equal(originals, Snapshot().Where(Function(entry) Not entry.Key.StartsWith(Full("B200") & Path.DirectorySeparatorChar)))
     End Sub
 
     <Theory>
