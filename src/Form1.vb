@@ -88,6 +88,7 @@ Public Class Form1
         btnCancel.Enabled = False
         If txtNewName.Text <> "" And txtOldStrg.Text <> "" Then
             'Inventor
+            Dim oApprComp As ApprenticeServerComponent = Nothing
             Try
 
                 ' Get information of existing design.
@@ -139,7 +140,7 @@ Public Class Form1
 
 
                 ' Create the component object as an areprentive server in invisible mode.
-                Dim oApprComp As New ApprenticeServerComponent
+                oApprComp = New ApprenticeServerComponent
 
                 For Each file In DrawFiles
                     ' Any path containing "OldVersions" is skipped. The match is case-sensitive.
@@ -288,6 +289,9 @@ Public Class Form1
                 ' Any failure ends the whole run. Copies already written stay in the target
                 ' folder.
                 MsgBox("Es ist ein unerwarteter Fehler aufgetreten.")
+            Finally
+                ' A run that ends early also closes the documents it left open.
+                If oApprComp IsNot Nothing Then oApprComp.Close()
             End Try
         Else
             MsgBox("Bitte Felder ausfüllen (mindestens 1 Zeichen von oben nach unten)")
