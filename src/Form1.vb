@@ -3,6 +3,8 @@ Imports Inventor
 
 Public Class Form1
 
+    ' Set once "Pfad wählen" has been shown, so that it isn't shown again on every keystroke.
+    Private pathAsked As Boolean
 
     ''' <summary>
     ''' The path box is disabled in the designer, so this dialog is the only way to set the source
@@ -66,9 +68,9 @@ Public Class Form1
             ' repeated there for NewDesign, so both must stay in step.
             lblNewDesignPath.Text = BaseDir + newDirectory
 
-        Else
+        ElseIf Not pathAsked Then
 
-
+            pathAsked = True
             MsgBox("Pfad wählen")
         End If
 
