@@ -306,7 +306,7 @@ Public Class Form1
     ''' <summary>
     ''' The order number box is editable only while its checkbox is checked.
     ''' </summary>
-    Private Sub Auftragscheib_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Auftragscheib.Click
+    Private Sub Auftragscheib_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Auftragscheib.Click
         If Auftragscheib.Checked = False Then
             Auftragsnr.Enabled = False
         Else
