@@ -191,7 +191,6 @@ Public Class Form1
                         oDrawFileSaveAs = oApprComp.FileSaveAs
 
                         ' Determine the location of the file, this works only for sub files though as this location is not changed as only the main folder will be renamed (same as main project file)
-                        Dim DrawFilePathPos As Integer = CurrentFilePath.LastIndexOf(Path.DirectorySeparatorChar) + 1  'berechnet die länge des pfades bis zum letzten \ (also dem Schrägstrich kurz davor)
                         ' The target path is the parent folder, the new design folder and the
                         ' renamed relative path, e.g. "C:\Proj\" + "B200" + "\Sub\B200-01.idw".
                         CurrentFilePath = BaseDir + NewDesign + SubLocation ' entnimmt eigentlich nur das namensschema, damit er künstlich die searchpath verändern kann
@@ -256,7 +255,6 @@ Public Class Form1
                                 End If
 
                                 ' Determine the location of the file, relative to the main project.
-                                DrawFilePathPos = CurrentRefFilePath.LastIndexOf(Path.DirectorySeparatorChar) + 1  'berechnet die länge des pfades bis zum letzten \ (also dem Schrägstrich kurz davor)
                                 CurrentRefFilePath = BaseDir + NewDesign + NewRefFileLocation ' entnimmt eigentlich nur das namensschema, damit er künstlich die searchpath verändern kann
 
                                 ' Ensure the file is located under the main project folder.
