@@ -154,7 +154,6 @@ Public Class Form1
                         ' Determine the files path.
                         Dim CurrentFilePath As String
                         CurrentFilePath = oDrawDoc.FullFileName
-                        CurrentFilePath = CurrentFilePath.Replace(txtOldStrg.Text, txtOldStrg.Text)
 
                         ' The path is relative to the source folder and starts with a path separator,
                         ' e.g. "C:\Proj\A100\Sub\A100-01.idw" gives "\Sub\A100-01.idw".
@@ -230,7 +229,6 @@ Public Class Form1
                             ' Only references inside the source folder are added to the save.
                             ' Files outside it are not copied.
                             If CurrentRefFilePath.StartsWith(txtDirectoryPath.Text & Path.DirectorySeparatorChar) Then
-                                CurrentRefFilePath = CurrentRefFilePath.Replace(txtOldStrg.Text, txtOldStrg.Text)
                                 Dim RefFileLocation As String = CurrentRefFilePath.Substring(txtDirectoryPath.Text.Length)
                                 Dim NewRefFileLocation As String = RefFileLocation.Replace(txtOldStrg.Text, txtNewName.Text)
                                 'Namen speichern
