@@ -141,7 +141,7 @@ Public Class Form1
                 DrawFiles = Directory.GetFiles(BaseDir + OldDesign, "*.idw", SearchOption.AllDirectories)
 
 
-                ' Create the component object as an areprentive server in invisible mode.
+                ' Create the component object as an apprentice server in invisible mode.
                 oApprComp = New ApprenticeServerComponent
 
                 For Each file In DrawFiles
